@@ -52,6 +52,9 @@ Public Class frmHauptform
         If Not System.IO.Directory.Exists(CommonAppDataFolder & "\PROTOKOLL") Then
             System.IO.Directory.CreateDirectory(CommonAppDataFolder & "\PROTOKOLL")
         End If
+        If Not System.IO.Directory.Exists(CommonAppDataFolder & "\Lizenz") Then
+            System.IO.Directory.CreateDirectory(CommonAppDataFolder & "\Lizenz")
+        End If
 
         DeleteFilesAfterXDays(CommonAppDataFolder & "\Protokoll", 9, "TXT")
 
@@ -361,7 +364,7 @@ Public Class frmHauptform
             End If
 
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Loop
 
         ' A failed or cancelled run resets the form and skips the shutdown countdown.
