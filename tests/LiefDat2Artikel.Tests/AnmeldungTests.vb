@@ -14,6 +14,8 @@ Public Class AnmeldungTests
     Public Sub Anmeldung_NimmtDenBenutzerAnUndWeistFalschesKennwortAb()
         Dim Form As frmHauptform = U.Hauptform(AutoLogin:=True)
         Assert.True(BPInitialisieren("Admin", "geheim", "Muster", "Muster Handel GmbH", "NEXT"))
+        Assert.True(BPArtikel_Initialisieren(False))
+        Assert.Equal({"1 Lieferdatum DateTime", "2 Farbe String", "3 Wiedervorlage DateTime"}, BPSelFeldArtikel.Values.Cast(Of BPSelFeldInfo).Select(Function(F) F.SelNumber & " " & F.Fieldinfo & " " & F.Fieldtype))
         Assert.False(BPInitialisieren("Admin", "falsch", "Muster", "Muster Handel GmbH", "NEXT"))
 
         Form.txtBPAnmeldename.Text = "Admin"
