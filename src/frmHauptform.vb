@@ -282,6 +282,7 @@ Public Class frmHauptform
     Sub LiefDat2Artikel_Abbruch()
         cmdAbbruch.Enabled = False
         cmdLogin.Enabled = True
+        cmdStart.Enabled = True
 
         ' Resets the counter so the next run starts without a pending cancel request.
         Abbruch_Angefordert_Counter = 0
@@ -337,6 +338,8 @@ Public Class frmHauptform
 
 
         cmdAbbruch.Enabled = True
+        ' Start stays disabled while the run lasts, so a second click cannot start a second worker.
+        cmdStart.Enabled = False
         BGWLiefdat_Status = BGW_Status.LAEUFT
 
         If BGWLiefDat2Artikel.IsBusy Then

@@ -23,6 +23,16 @@ Public Class LaufTests
     End Sub
 
     <Fact>
+    Public Sub Start_WaehrendDesLaufsStartetKeinenZweitenLauf()
+        Dim Form As frmHauptform = U.Angemeldet(Feld)
+        Umgebung.WaehrendDesLaufs(Form, AddressOf Form.cmdStart.PerformClick)
+
+        Form.cmdStart.PerformClick()
+
+        Assert.Single(Text.RegularExpressions.Regex.Matches(U.Protokolltext(), "Lieferdaten werden gesucht"))
+    End Sub
+
+    <Fact>
     Public Sub Start_LeererBestelleingangEndetRot()
         Dim DS As New DataSet
         DS.ReadXml(Path.Combine(U.Daten, "BpNT.xml"), XmlReadMode.ReadSchema)
@@ -34,6 +44,7 @@ Public Class LaufTests
 
         Assert.Equal(Color.LightCoral, Form.lblMeldung.BackColor)
         Assert.True(Form.cmdLogin.Enabled)
+        Assert.True(Form.cmdStart.Enabled)
         Assert.Contains("Kann keinen Lieferantenbestelleingang finden.", U.Protokolltext())
     End Sub
 

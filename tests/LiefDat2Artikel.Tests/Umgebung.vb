@@ -89,6 +89,14 @@ Public Class Umgebung
         Return Texte
     End Function
 
+    ''' <summary>Runs Aktion once, when the worker's first progress report reaches the form.</summary>
+    Public Shared Sub WaehrendDesLaufs(ByVal Form As frmHauptform, ByVal Aktion As Action)
+        Dim Erledigt As Boolean = False
+        AddHandler Form.BGWLiefDat2Artikel.ProgressChanged, Sub()
+                                                                If Not Erledigt Then Erledigt = True : Aktion()
+                                                            End Sub
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each Form As frmHauptform In Formulare
             If Not Form.IsDisposed Then Form.Close()
