@@ -30,6 +30,15 @@ Public Class frmHauptform
         If BPArtikelSelektionsFeld <> "-----" And BPArtikelSelektionsFeld <> "" Then
             INI.INIWrite(CommonAppDataFolder & "\LiefDat2Artikel.ini", "EINSTELLUNGEN", "ARTIKELSEL", ComboArtikelLiefDat.Text)
         End If
+
+        ' Closing counts as a Stop click, so a run in cmdStart_Click ends as aborted. A running
+        ' worker still uses the log and the büro+ tables: the window waits for its
+        ' RunWorkerCompleted before both are closed.
+        Abbruch_Angefordert_Counter += 1
+        If BGWLiefDat2Artikel.IsBusy Then BGWLiefDat2Artikel.CancelAsync()
+        Do While BGWLiefDat2Artikel.IsBusy
+            System.Windows.Forms.Application.DoEvents()
+        Loop
         Protokoll.Close()
 
         BPAPP_ComObject_loeschen(True)

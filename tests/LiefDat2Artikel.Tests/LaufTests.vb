@@ -33,6 +33,17 @@ Public Class LaufTests
     End Sub
 
     <Fact>
+    Public Sub Schliessen_WaehrendDesLaufsWartetAufDenLauf()
+        Dim Form As frmHauptform = U.Angemeldet(Feld)
+        Umgebung.WaehrendDesLaufs(Form, AddressOf Form.Close)
+
+        Assert.Empty(Umgebung.Meldungen(AddressOf Form.cmdStart.PerformClick))
+
+        Assert.True(Form.IsDisposed)
+        Assert.Matches("BGWLiefDat2Artikel: (ABBRUCH|FERTIG)", U.Protokolltext())
+    End Sub
+
+    <Fact>
     Public Sub Start_LeererBestelleingangEndetRot()
         Dim DS As New DataSet
         DS.ReadXml(Path.Combine(U.Daten, "BpNT.xml"), XmlReadMode.ReadSchema)
