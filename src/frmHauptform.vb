@@ -457,14 +457,15 @@ Public Class frmHauptform
                 ' ----- Es gibt einen Lieferdatum 
                 Protokoll.WriteEntry("ArtNr: " & NeueZahl & " - Lieferdatum: " & Lieferdatum.ToString & " gefunden", 999)
 
-                ' Keeps the earliest delivery date per article. Example: 15.03. is stored first
-                ' and 10.03. comes later, so 10.03. replaces it. An equal date keeps the first
-                ' entry, because the test below is strictly greater.
+                ' Keeps the delivery date nearest in the future per article. Of two dates on the
+                ' same side of today the earlier one is kept; of a past and a future date the
+                ' future one. Example: 15.03. is stored first and 10.03. comes later, so 10.03.
+                ' replaces it. An equal date keeps the first entry, because the test is strict.
                 If Artikelliste.Contains(NeueZahl) = False Then
                     Artikelliste.Add(NeueZahl, Lieferdatum)
                 Else
                     LiefDatum = Artikelliste.Item(NeueZahl)
-                    If LiefDatum > Lieferdatum Then
+                    If IIf((LiefDatum < Today) = (Lieferdatum < Today), LiefDatum > Lieferdatum, LiefDatum < Lieferdatum) Then
                         Protokoll.WriteEntry("Jüngeres Lieferdatum gefunden.", 999)
                         Artikelliste.Remove(NeueZahl)
                         Artikelliste.Add(NeueZahl, Lieferdatum)

@@ -12,12 +12,12 @@ Public Class LaufTests
 
         Assert.Equal("alles abgearbeitet - Programm wird gleich beendet...", Form.lblMeldung.Text)
         Dim Artikel As DataTable = U.Tabelle("Artikel")
-        Assert.Equal(#3/10/2027#, Artikel.Rows(0)("Sel1"))
-        Assert.Equal(#4/1/2027#, Artikel.Rows(1)("Sel1"))
-        Assert.Equal(#1/5/2027#, Artikel.Rows(2)("Sel1"))
+        Assert.Equal(#3/10/2037#, Artikel.Rows(0)("Sel1"))
+        Assert.Equal(#4/1/2037#, Artikel.Rows(1)("Sel1"))
+        Assert.Equal(#1/5/2037#, Artikel.Rows(2)("Sel1"))
         Dim Protokolltext As String = U.Protokolltext()
-        Assert.Contains("ArtNr: A100 - Lieferdatum: 10.03.2027 00:00:00 gesetzt.", Protokolltext)
-        Assert.Contains("ArtNr: A200 - Lieferdatum: 01.04.2027 00:00:00 war schon gesetzt.", Protokolltext)
+        Assert.Contains("ArtNr: A100 - Lieferdatum: 10.03.2037 00:00:00 gesetzt.", Protokolltext)
+        Assert.Contains("ArtNr: A200 - Lieferdatum: 01.04.2037 00:00:00 war schon gesetzt.", Protokolltext)
         Assert.Contains("Der Artikel: X999 ist nicht vorhanden", Protokolltext)
         Assert.Equal("SEL1", INIWert("EINSTELLUNGEN", "ARTIKELSEL").Substring(0, 4))
     End Sub
