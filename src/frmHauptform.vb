@@ -567,7 +567,6 @@ ProgrammEnde:
 
     Private Sub BGWLiefDat2Artikel_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BGWLiefDat2Artikel.ProgressChanged
 
-        Dim worker As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
         Dim BGWProgress As BGWProgress = CType(e.UserState, BGWProgress)
 
         If BGWProgress.Art = BGWProgressArt.FORTSCHRITTSANZEIGE Then
