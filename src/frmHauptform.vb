@@ -407,10 +407,10 @@ Public Class frmHauptform
         Dim BGWProgress As New BGWProgress
         Dim Lieferdatum As Date = Now
         Dim Artikelliste As New Hashtable
-        Dim NeueZahl As String = ""
+        Dim Artikelnummer As String = ""
         Dim count As Integer = 0
         Dim Rekordanzahl As Integer = 0
-        Dim LiefDatum As Date = "01.01.1900"
+        Dim BisherigesLieferdatum As Date = "01.01.1900"
 
         Artikelliste.Clear()
 
@@ -445,30 +445,30 @@ Public Class frmHauptform
 
         Do Until BPBestelleingang.Eof = True
             Try
-                NeueZahl = StringNOTDBNull(BPBestelleingang.Fields.Item("ArtNr").Text, "")
+                Artikelnummer = StringNOTDBNull(BPBestelleingang.Fields.Item("ArtNr").Text, "")
                 Lieferdatum = DateNOTDBNull(BPBestelleingang.Fields.Item("LiefDat").Value, #1/1/1900#)
             Catch ex As Exception
 
             End Try
 
-            If NeueZahl = "" Then
+            If Artikelnummer = "" Then
                 ' ----- Keine Artikelnummer
             ElseIf Not Lieferdatum.Year = 1900 Then
                 ' ----- Es gibt einen Lieferdatum 
-                Protokoll.WriteEntry("ArtNr: " & NeueZahl & " - Lieferdatum: " & Lieferdatum.ToString & " gefunden", 999)
+                Protokoll.WriteEntry("ArtNr: " & Artikelnummer & " - Lieferdatum: " & Lieferdatum.ToString & " gefunden", 999)
 
                 ' Keeps the delivery date nearest in the future per article. Of two dates on the
                 ' same side of today the earlier one is kept; of a past and a future date the
                 ' future one. Example: 15.03. is stored first and 10.03. comes later, so 10.03.
                 ' replaces it. An equal date keeps the first entry, because the test is strict.
-                If Artikelliste.Contains(NeueZahl) = False Then
-                    Artikelliste.Add(NeueZahl, Lieferdatum)
+                If Artikelliste.Contains(Artikelnummer) = False Then
+                    Artikelliste.Add(Artikelnummer, Lieferdatum)
                 Else
-                    LiefDatum = Artikelliste.Item(NeueZahl)
-                    If IIf((LiefDatum < Today) = (Lieferdatum < Today), LiefDatum > Lieferdatum, LiefDatum < Lieferdatum) Then
+                    BisherigesLieferdatum = Artikelliste.Item(Artikelnummer)
+                    If IIf((BisherigesLieferdatum < Today) = (Lieferdatum < Today), BisherigesLieferdatum > Lieferdatum, BisherigesLieferdatum < Lieferdatum) Then
                         Protokoll.WriteEntry("Jüngeres Lieferdatum gefunden.", 999)
-                        Artikelliste.Remove(NeueZahl)
-                        Artikelliste.Add(NeueZahl, Lieferdatum)
+                        Artikelliste.Remove(Artikelnummer)
+                        Artikelliste.Add(Artikelnummer, Lieferdatum)
                     End If
                 End If
             End If
