@@ -465,7 +465,7 @@ Public Class frmHauptform
                     Artikelliste.Add(Artikelnummer, Lieferdatum)
                 Else
                     BisherigesLieferdatum = Artikelliste.Item(Artikelnummer)
-                    If IIf((BisherigesLieferdatum < Today) = (Lieferdatum < Today), BisherigesLieferdatum > Lieferdatum, BisherigesLieferdatum < Lieferdatum) Then
+                    If If((BisherigesLieferdatum < Today) = (Lieferdatum < Today), BisherigesLieferdatum > Lieferdatum, BisherigesLieferdatum < Lieferdatum) Then
                         Protokoll.WriteEntry("Jüngeres Lieferdatum gefunden.", 999)
                         Artikelliste.Remove(Artikelnummer)
                         Artikelliste.Add(Artikelnummer, Lieferdatum)
